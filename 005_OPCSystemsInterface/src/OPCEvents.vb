@@ -1,0 +1,5 @@
+''' <summary>
+''' Listeners receive logged data records as an untyped object array.
+''' </summary>
+Public Delegate Sub LogDataArrivedHandler(ByVal logData() As Object)
+Public Delegate Sub MessageArrivedHandler(ByVal msg As String)
