@@ -3,3 +3,6 @@
 ''' </summary>
 Public Delegate Sub LogDataArrivedHandler(ByVal logData() As Object)
 Public Delegate Sub MessageArrivedHandler(ByVal msg As String)
+Public Delegate Sub AlarmDataArrivedHandler(ByVal alarmData() As Object)
+Public Delegate Sub AlarmLogDataArrivedHandler(ByVal alarmLogData() As Object)
+Public Delegate Sub ClientDataArrivedHandler(ByVal clientData() As Object)
