@@ -16,7 +16,7 @@ Public Class SystemDashboard
     Private m_OffLine As String()
     Private m_AlarmsAckedOrClosed As String()
     Private m_AlarmsWithNMotification As String()
-    Private m_RealTime As List(Of String)
+    Private m_RealTime As String()
     Public m_lstRealTime As New ObservableCollection(Of Class2Column)
     Public m_lstAlarmsWithNotification As New ObservableCollection(Of Class2Column)
     Public m_lstAlarmsAckedOrClosed As New ObservableCollection(Of Class2Column)
