@@ -17,10 +17,6 @@ Public Class LoginForm1Tests
         "  </appSettings>",
         "</configuration>", "")
 
-    Private Shared Function FindControl(form As Form, name As String) As Control
-        Return form.Controls(name)
-    End Function
-
     ''' <summary>Shows the form, closing any message box that Load raises, and returns it.</summary>
     Private Shared Function ShowForm(ByRef messages As List(Of String)) As Form
         Dim seen As New List(Of String)
@@ -51,12 +47,12 @@ Public Class LoginForm1Tests
         Dim messages As List(Of String) = Nothing
         Dim form = ShowForm(messages)
 
-        Assert.Equal("operator", FindControl(form, "UsernameTextBox").Text)
-        Assert.Equal("secret", FindControl(form, "PasswordTextBox").Text)
+        Assert.Equal("operator", form.Controls("UsernameTextBox").Text)
+        Assert.Equal("secret", form.Controls("PasswordTextBox").Text)
 
-        FindControl(form, "UsernameTextBox").Text = "admin"
-        FindControl(form, "PasswordTextBox").Text = "n3w"
-        CType(FindControl(form, "OK"), Button).PerformClick()
+        form.Controls("UsernameTextBox").Text = "admin"
+        form.Controls("PasswordTextBox").Text = "n3w"
+        CType(form.Controls("OK"), Button).PerformClick()
 
         Assert.True(form.IsDisposed)
         Assert.Equal(SampleConfig.Replace("value=""operator""", "value=""admin""").Replace("value=""secret""", "value=""n3w"""),
@@ -69,8 +65,8 @@ Public Class LoginForm1Tests
         File.WriteAllText(ConfigPath, SampleConfig)
         Dim messages As List(Of String) = Nothing
         Dim form = ShowForm(messages)
-        FindControl(form, "UsernameTextBox").Text = "admin"
-        CType(FindControl(form, "Cancel"), Button).PerformClick()
+        form.Controls("UsernameTextBox").Text = "admin"
+        CType(form.Controls("Cancel"), Button).PerformClick()
 
         Assert.True(form.IsDisposed)
         Assert.Equal(SampleConfig, File.ReadAllText(ConfigPath))

@@ -52,6 +52,10 @@ namespace ObroVik.RTD
 		private bool valueChanged;
 		private bool checkOldValue;
 		/// <summary>
+		/// The answer for a topic no RefreshData handler serves; the RTD server gives it for strings no topic matches.
+		/// </summary>
+		internal const string UnrecognizedValue = "Unrecognized";
+		/// <summary>
 		/// This event fires on refreshing data of the RTD topic.
 		/// </summary>
 		[Description("This event fires on refreshing data of the RTD topic.")]
@@ -1000,7 +1004,7 @@ namespace ObroVik.RTD
 			}
 			else
 			{
-				return "Unrecognized";
+				return UnrecognizedValue;
 			}
 		}
 

@@ -45,7 +45,7 @@ namespace ObroVik.RTD
 			ADXRTDTopic topic = FindTopic(parts);
 			if (topic == null)
 			{
-				return "Unrecognized";
+				return ADXRTDTopic.UnrecognizedValue;
 			}
 			if (topic.TopicID != -1)
 			{

@@ -67,7 +67,7 @@ namespace ObroVik.Projects.Common
 			{
 				foreach (Type type in GetComClasses(assembly))
 				{
-					string clsid = "CLSID\\" + type.GUID.ToString("B").ToUpperInvariant();
+					string clsid = "CLSID\\" + ClsidOf(type);
 					string progId = GetProgId(type);
 					using (RegistryKey key = classes.CreateSubKey(clsid))
 					{
@@ -94,7 +94,7 @@ namespace ObroVik.Projects.Common
 						key.SetValue(string.Empty, type.FullName);
 						using (RegistryKey clsidKey = key.CreateSubKey("CLSID"))
 						{
-							clsidKey.SetValue(string.Empty, type.GUID.ToString("B").ToUpperInvariant());
+							clsidKey.SetValue(string.Empty, ClsidOf(type));
 						}
 					}
 					if (callRegisterFunctions)
@@ -119,7 +119,7 @@ namespace ObroVik.Projects.Common
 					{
 						CallComFunctions(type, typeof(ComUnregisterFunctionAttribute), admin);
 					}
-					classes.DeleteSubKeyTree("CLSID\\" + type.GUID.ToString("B").ToUpperInvariant(), !ignoreMissing);
+					classes.DeleteSubKeyTree("CLSID\\" + ClsidOf(type), !ignoreMissing);
 					classes.DeleteSubKeyTree(GetProgId(type), !ignoreMissing);
 				}
 			}
@@ -152,6 +152,11 @@ namespace ObroVik.Projects.Common
 			return visible == null || visible.Value;
 		}
 
+		private static string ClsidOf(Type type)
+		{
+			return type.GUID.ToString("B").ToUpperInvariant();
+		}
+
 		private static string GetProgId(Type type)
 		{
 			ProgIdAttribute progId = (ProgIdAttribute)Attribute.GetCustomAttribute(type, typeof(ProgIdAttribute), false);
@@ -164,7 +169,7 @@ namespace ObroVik.Projects.Common
 		/// </summary>
 		private static void CallComFunctions(Type type, Type attribute, bool admin)
 		{
-			string key = (admin ? "HKEY_LOCAL_MACHINE" : "HKEY_CURRENT_USER") + @"\Software\Classes\CLSID\" + type.GUID.ToString("B").ToUpperInvariant();
+			string key = (admin ? "HKEY_LOCAL_MACHINE" : "HKEY_CURRENT_USER") + @"\Software\Classes\CLSID\" + ClsidOf(type);
 			for (Type t = type; t != null; t = t.BaseType)
 			{
 				foreach (MethodInfo method in t.GetMethods(BindingFlags.Static | BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.DeclaredOnly))
