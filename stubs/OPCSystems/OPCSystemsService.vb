@@ -1,6 +1,8 @@
 ' Stand-in for the OPC Systems service, a server that commands devices and is not rebuilt here: a tag
 ' table read from OPCSystemsTags.txt beside the program, one Group.Tag.Parameter=Value a line, with ";"
 ' between the items of a list value. Node names, "\\node\" prefixes and aliases all reach this one table.
+' A write of True to a customer's Refresh.Value tag is a refresh: after the change is raised, the
+' service reads the tag table file again, then writes False to that tag.
 Imports System.Globalization
 Imports System.IO
 
@@ -78,6 +80,15 @@ Friend NotInheritable Class OPCSystemsService
             Values(TagPath) = Value
         End SyncLock
         RaiseEvent TagChanged(TagPath)
+        If True.Equals(Value) AndAlso TagPath.EndsWith(".Refresh.Value") Then
+            SyncLock Values
+                Paths.Clear()
+                Values.Clear()
+                m_Loaded = False
+                Load()
+            End SyncLock
+            Write(FullPath, False)
+        End If
     End Sub
 
     ''' <summary>
