@@ -21,14 +21,14 @@ Public Class LoginForm1
         ' example, in value="op"/> the start is 7 past the "v".
         iStartpos = Line.LastIndexOf("value=""") + 7
         iEndPos = Line.LastIndexOf("""/>")
-        strUserName = Me.UsernameTextBox.Text
+        strUserName = System.Security.SecurityElement.Escape(Me.UsernameTextBox.Text)
         'Substitute the line with the old user name with the one with the new user name
         AllLinesFromFile.Item(m_UserNameIndex) = Line.Substring(0, iStartpos) + strUserName + Line.Substring(iEndPos)
 
         Line = AllLinesFromFile.Item(m_PasswordIndex)
         iStartpos = Line.LastIndexOf("value=""") + 7
         iEndPos = Line.LastIndexOf("""/>")
-        strPassword = Me.PasswordTextBox.Text
+        strPassword = System.Security.SecurityElement.Escape(Me.PasswordTextBox.Text)
         'Substitute the line which with the old password with the one with the new password
         AllLinesFromFile.Item(m_PasswordIndex) = Line.Substring(0, iStartpos) + strPassword + Line.Substring(iEndPos)
 
@@ -96,8 +96,8 @@ Public Class LoginForm1
         i = 0
         ' If several lines match, the last one wins, and one line can set both indexes.
         For Each Line In AllLinesFromFile
-            If Line.Contains("UserName") Then m_UserNameIndex = i
-            If Line.Contains("Password") Then m_PasswordIndex = i
+            If Line IsNot Nothing AndAlso Line.Contains("UserName") Then m_UserNameIndex = i
+            If Line IsNot Nothing AndAlso Line.Contains("Password") Then m_PasswordIndex = i
             i = i + 1
         Next
         If m_UserNameIndex < 0 Then
@@ -117,12 +117,12 @@ Public Class LoginForm1
         Line = AllLinesFromFile.Item(m_UserNameIndex)
         iStartPos = Line.LastIndexOf("value=""") + 7
         iEndPos = Line.LastIndexOf("""/>")
-        strUserName = Line.Substring(iStartPos, iEndPos - iStartPos)
+        strUserName = System.Net.WebUtility.HtmlDecode(Line.Substring(iStartPos, iEndPos - iStartPos))
 
         Line = AllLinesFromFile.Item(m_PasswordIndex)
         iStartPos = Line.LastIndexOf("value=""") + 7
         iEndPos = Line.LastIndexOf("""/>")
-        strPassword = Line.Substring(iStartPos, iEndPos - iStartPos)
+        strPassword = System.Net.WebUtility.HtmlDecode(Line.Substring(iStartPos, iEndPos - iStartPos))
 
         Me.UsernameTextBox.Text = strUserName
         Me.PasswordTextBox.Text = strPassword

@@ -61,6 +61,26 @@ Public Class LoginForm1Tests
     End Sub
 
     <Fact>
+    Public Sub OkKeepsTheFileWellFormedForValuesWithXmlCharactersAndLoadShowsThemAgain()
+        File.WriteAllText(ConfigPath, SampleConfig)
+        Dim messages As List(Of String) = Nothing
+        Dim form = ShowForm(messages)
+        form.Controls("UsernameTextBox").Text = "Tom & ""Jerry"" <ops>"
+        form.Controls("PasswordTextBox").Text = "p'w&amp;"
+        CType(form.Controls("OK"), Button).PerformClick()
+
+        Dim written As New Xml.XmlDocument
+        written.Load(ConfigPath)
+        Assert.Equal("Tom & ""Jerry"" <ops>", written.SelectSingleNode("//add[@key='UserName']/@value").Value)
+        Assert.Equal("p'w&amp;", written.SelectSingleNode("//add[@key='Password']/@value").Value)
+
+        form = ShowForm(messages)
+        Assert.Equal("Tom & ""Jerry"" <ops>", form.Controls("UsernameTextBox").Text)
+        Assert.Equal("p'w&amp;", form.Controls("PasswordTextBox").Text)
+        form.Close()
+    End Sub
+
+    <Fact>
     Public Sub CancelWritesNothing()
         File.WriteAllText(ConfigPath, SampleConfig)
         Dim messages As List(Of String) = Nothing
