@@ -256,7 +256,7 @@ namespace ObroVik.RTD
 		/// <summary>
 		/// Returns or sets a custom string value associated with the component. 
 		/// </summary>
-		[System.ComponentModel.Browsable(true), System.ComponentModel.DefaultValue("Returns or sets a custom string value associated with the component.")]		
+		[Description("Returns or sets a custom string value associated with the component."), System.ComponentModel.Browsable(true), System.ComponentModel.DefaultValue("")]		
 		public string Tag
 		{
 			get
