@@ -77,7 +77,7 @@ Public Class MainWindow
             m_NetworkNode = My.Settings.NetworkNode
         End If
 
-        m_NetworkNode = "opc-server.example"
+        If m_NetworkNode = "" Then m_NetworkNode = "opc-server.example"
         ' Maps localhost to the server node.
         m_NetworkNodes.AddNetworkNodeAlias("localhost", m_NetworkNode)
 
@@ -147,8 +147,8 @@ Public Class MainWindow
             TestPage.Text = "Get Group Names" & vbCrLf
         End If
 
-        ' Any Errors
-        If GroupNames Is Nothing Then
+        ' Any Errors, or no customers to select
+        If GroupNames Is Nothing OrElse GroupNames.Count = 0 Then
             Return False
         End If
 
@@ -185,15 +185,15 @@ Public Class MainWindow
             ComboBox1.ItemsSource = Customers
             ComboBox1.DisplayMemberPath = "CustomerName"
             ComboBox1.SelectedValuePath = "CustomerID"
+            ComboBox1.SelectedValue = "CustomerID"
             ' Selecting index 0 raises SelectionChanged, which starts the unit load. This only
             ' happens when m_LoggedIn is True and m_MainRefresh is False.
             ComboBox1.SelectedIndex = 0
-
-            ComboBox1.SelectedValue = "CustomerID"
         Catch ex As Exception
             If m_LoadTestPage Then
                 TestPage.Text = ex.Message & vbCrLf
             End If
+            MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
 
             Return False
         End Try
@@ -234,6 +234,7 @@ Public Class MainWindow
     ''' <summary>
     ''' Runs on the UI thread, so it may touch the controls. The steps after the If block run on
     ''' success, cancel and error alike, which always restores the cursor and clears m_bwRunning.
+    ''' A customer picked while the load ran is loaded instead, and these steps wait for that load.
     ''' </summary>
     Private Sub bw_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs)
         If m_LoadTestPage Then
@@ -241,6 +242,12 @@ Public Class MainWindow
         End If
 
         Dim interval() As Integer
+
+        If ComboBox1.SelectedIndex >= 0 AndAlso ComboBox1.SelectedValue <> m_Customer Then
+            m_Customer = ComboBox1.SelectedValue
+            bw.RunWorkerAsync()
+            Return
+        End If
 
         ' If thread canceled then we couldn't get the groups, so do not proceed
         If e.Cancelled Then
@@ -261,7 +268,8 @@ Public Class MainWindow
 
                 Dim RTU As ClassRTU
                 Dim AddTreeViewItem As New TreeViewItem
-                ' A SelectedIndex of -1 throws here. The catch then leaves the tree empty.
+                ' A SelectedIndex of -1 throws here. The catch then shows the error and leaves the
+                ' tree empty.
                 AddTreeViewItem.Header = Customers(ComboBox1.SelectedIndex).CustomerName
 
                 Dim TempName As String = ""
@@ -318,7 +326,7 @@ Public Class MainWindow
                     ' Nothing compares equal to "".
                     If RTU.RTUName <> "" And RTU.RTUName <> "System Dashboard" Then
                         ' If this call returns Nothing, ToList throws. The catch then skips adding
-                        ' the whole customer node.
+                        ' the whole customer node and shows the error.
                         m_Templates = m_OPCSystemsComponent1.GetGroupNames(m_Root & "." & m_Customer & "." & RTU.RTUID, m_NetworkNode, m_ErrorString).ToList()
                         CheckDataTree.Header = RTU.RTUName
                         For Each OneTemplate In m_Templates
@@ -345,6 +353,7 @@ Public Class MainWindow
                 If m_LoadTestPage Then
                     TestPage.Text = ex.Message & vbCrLf
                 End If
+                MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
             End Try
 
         End If
@@ -445,8 +454,9 @@ Public Class MainWindow
             TestPage.Text = "Combo Selected Item Changed" & vbCrLf
         End If
 
-        ' This is updated even while a load is running. The worker reads m_Customer, so it may
-        ' pick up the new value.
+        ' The worker reads m_Customer, so it keeps the customer being loaded until that load
+        ' completes, which then loads this pick.
+        If m_bwRunning Then Return
         m_Customer = ComboBox1.SelectedValue
 
         ' "CustomerID" is the literal that FindCustomerName assigns to SelectedValue, and it never
@@ -455,8 +465,7 @@ Public Class MainWindow
             Return
         End If
 
-        ' BackgroundWorker cannot run twice at once. A selection made during a load is dropped
-        ' rather than queued.
+        ' BackgroundWorker cannot run twice at once.
         If m_bwRunning = False Then
             ' If test page then load the combo box changed so we can find out where things go wrong
             If m_LoadTestPage Then
