@@ -15,7 +15,7 @@ namespace ObroVik.RTD
 	{
 		public static readonly System.Collections.ArrayList Topics = new System.Collections.ArrayList();
 		/// <summary>
-		/// Keyed list kept alongside Topics. Nothing in this file reads or writes it.
+		/// The connected topics, keyed by the spreadsheet's topic ID; OBDELIXRTDServerModule keeps it.
 		/// </summary>
 		public static readonly System.Collections.SortedList TopicsID = new System.Collections.SortedList();
 	}

@@ -71,7 +71,7 @@ namespace ObroVik.RTD {
             AppDomain currentDomain = null;
             int result = ERROR_FILE_NOT_FOUND;
             try {
-                string logFilePath2;
+                string defaultLogFilePath;
                 if (generateLogFile) {
                     if (!string.IsNullOrEmpty(logFilePath)) {
                         if (System.IO.File.Exists(logFilePath)) {
@@ -82,14 +82,14 @@ namespace ObroVik.RTD {
                         // If no path is given, a folder is looked up from the loader manifest
                         // beside the base directory, falling back to a ObroVik folder under My
                         // Documents.
-                        logFilePath2 = Utilities.GetLoaderLogPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "adxloader.dll.manifest"));
-                        if (string.IsNullOrEmpty(logFilePath2)) {
-                            logFilePath2 = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), @"ObroVik\" + this.logFileName);
+                        defaultLogFilePath = Utilities.GetLoaderLogPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "adxloader.dll.manifest"));
+                        if (string.IsNullOrEmpty(defaultLogFilePath)) {
+                            defaultLogFilePath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), @"ObroVik\" + this.logFileName);
                         } else {
-                            logFilePath2 = Path.Combine(logFilePath2, this.logFileName);
+                            defaultLogFilePath = Path.Combine(defaultLogFilePath, this.logFileName);
                         }
-                        if (System.IO.File.Exists(logFilePath2)) {
-                            this.logFile = new System.IO.FileStream(logFilePath2, System.IO.FileMode.Open, System.IO.FileAccess.ReadWrite, FileShare.ReadWrite);
+                        if (System.IO.File.Exists(defaultLogFilePath)) {
+                            this.logFile = new System.IO.FileStream(defaultLogFilePath, System.IO.FileMode.Open, System.IO.FileAccess.ReadWrite, FileShare.ReadWrite);
                             this.logFile.Seek(0, System.IO.SeekOrigin.End);
                         }
                     }
@@ -105,9 +105,9 @@ namespace ObroVik.RTD {
                 WriteToLog("Success.");
 
                 // test Bit/Wow64 Support
-                bool bit32_is_supported = false;
-                bool show_false_button = true;
-                OBDELIXTargetRegistryHive target_trh = OBDELIXTargetRegistryHive.trh32Bits;
+                bool dual = false;
+                bool isWow64 = true;
+                OBDELIXTargetRegistryHive target = OBDELIXTargetRegistryHive.trh32Bits;
                 // The first pass writes the 32-bit registry view. If Wow64 is detected, the flag
                 // is set and a second pass writes the 64-bit view; that pass clears the flag
                 // again, so the loop runs at most twice.
@@ -115,33 +115,33 @@ namespace ObroVik.RTD {
                     if (register) {
                         // The flag is false only on the first pass, so progress messages are
                         // logged once, not once per view.
-                        if (!bit32_is_supported)
+                        if (!dual)
                             if (adminRegistration)
                                 WriteToLog("Registering the '" + assemblyIdentity + "' assembly (administrator).");
                             else
                                 WriteToLog("Registering the '" + assemblyIdentity + "' assembly (user).");
-                        Utilities.Instance.RegisterAssembly(asm, true, adminRegistration, target_trh, true);
-                        if (!bit32_is_supported)
+                        Utilities.Instance.RegisterAssembly(asm, true, adminRegistration, target, true);
+                        if (!dual)
                             WriteToLog("The ' " + assemblyIdentity + "' assembly has been registered successfully.");
                     } else	{
-                        if (!bit32_is_supported)
+                        if (!dual)
                             if (adminRegistration)
                                 WriteToLog("Unregistering the '" + assemblyIdentity + "' assembly (administrator).");
                             else
                                 WriteToLog("Unregistering the '" + assemblyIdentity + "' assembly (user).");
-                        Utilities.Instance.UnregisterAssembly(asm, adminRegistration, target_trh, true, true);
-                        if (!bit32_is_supported)
+                        Utilities.Instance.UnregisterAssembly(asm, adminRegistration, target, true, true);
+                        if (!dual)
                             WriteToLog("The ' " + assemblyIdentity + "' assembly has been unregistered successfully.");
                     }
-                    if (!bit32_is_supported) {
-                        if (Utilities.CheckSystemWow64Support(ref show_false_button)) {
-                            bit32_is_supported = true;
-                            target_trh = OBDELIXTargetRegistryHive.trh64Bits;
+                    if (!dual) {
+                        if (Utilities.CheckSystemWow64Support(ref isWow64)) {
+                            dual = true;
+                            target = OBDELIXTargetRegistryHive.trh64Bits;
                         }
                     }
                     else
-                        bit32_is_supported = false;
-                } while (bit32_is_supported);
+                        dual = false;
+                } while (dual);
                 // Reached only if every pass succeeded.
                 result = S_OK;
 
@@ -181,23 +181,23 @@ namespace ObroVik.RTD {
                 currentDomain.AssemblyResolve += new ResolveEventHandler(AssemblyResolveEventHandler);
                 asm = currentDomain.Load(assemblyIdentity);
                 // test Bit/Wow64 Support
-                bool bit32_is_supported = false;
-                bool show_false_button = true;
-                OBDELIXTargetRegistryHive target_trh = OBDELIXTargetRegistryHive.trh32Bits;
+                bool dual = false;
+                bool isWow64 = true;
+                OBDELIXTargetRegistryHive target = OBDELIXTargetRegistryHive.trh32Bits;
                 do {
                     if (register) {
-                        Utilities.Instance.RegisterAssembly(asm, true, false, target_trh, true);
+                        Utilities.Instance.RegisterAssembly(asm, true, false, target, true);
                     } else {
-                        Utilities.Instance.UnregisterAssembly(asm, false, target_trh, true, true);
+                        Utilities.Instance.UnregisterAssembly(asm, false, target, true, true);
                     }
-                    if (!bit32_is_supported) {
-                        if (Utilities.CheckSystemWow64Support(ref show_false_button)) {
-                            bit32_is_supported = true;
-                            target_trh = OBDELIXTargetRegistryHive.trh64Bits;
+                    if (!dual) {
+                        if (Utilities.CheckSystemWow64Support(ref isWow64)) {
+                            dual = true;
+                            target = OBDELIXTargetRegistryHive.trh64Bits;
                         }
                     } else
-                        bit32_is_supported = false;
-                } while (bit32_is_supported);
+                        dual = false;
+                } while (dual);
 
                 // For any positive flags, each class whose direct base type name contains
                 // "OBDELIXClickOnceModule" is created and its base's non-public DoClickOnceAction is
@@ -209,20 +209,20 @@ namespace ObroVik.RTD {
                     object module = null;
                     object[] parameters = { flags };
                     asmTypes = asm.GetTypes();
-                    for (int local = 0; local < asmTypes.Length; local++) {
-                        asmType = asmTypes[local];
+                    for (int i = 0; i < asmTypes.Length; i++) {
+                        asmType = asmTypes[i];
                         if (asmType.IsClass) {
 							if (asmType.BaseType != null) {
 								baseName = asmType.BaseType.Name;
 								if (Utilities.IndexOfOBDELIXString(baseName, "OBDELIXClickOnceModule") >= 0) {
 									// The method is looked up on the base type, since the derived
 									// module class need not declare it.
-									MethodInfo mi = asmTypes[local].BaseType.GetMethod("DoClickOnceAction", BindingFlags.IgnoreCase |
+									MethodInfo mi = asmTypes[i].BaseType.GetMethod("DoClickOnceAction", BindingFlags.IgnoreCase |
                                         BindingFlags.Instance | BindingFlags.InvokeMethod | BindingFlags.NonPublic);
 									if (mi != null) {
 										try {
 											// Needs a public parameterless constructor.
-											module = Activator.CreateInstance(asmTypes[local]);
+											module = Activator.CreateInstance(asmTypes[i]);
 											if (module != null) {
 												mi.Invoke(module, parameters);
 											}
@@ -271,23 +271,23 @@ namespace ObroVik.RTD {
                     asm = Assembly.LoadFrom(dllPath);
 
                     // test Bit/Wow64 Support
-                    bool bit32_is_supported = false;
-                    bool show_false_button = true;
-                    OBDELIXTargetRegistryHive target_trh = OBDELIXTargetRegistryHive.trh32Bits;
+                    bool dual = false;
+                    bool isWow64 = true;
+                    OBDELIXTargetRegistryHive target = OBDELIXTargetRegistryHive.trh32Bits;
                     do {
                         if (register) {
-                            Utilities.Instance.RegisterAssembly(asm, true, false, target_trh, true);
+                            Utilities.Instance.RegisterAssembly(asm, true, false, target, true);
                         } else {
-                            Utilities.Instance.UnregisterAssembly(asm, false, target_trh, true, true);
+                            Utilities.Instance.UnregisterAssembly(asm, false, target, true, true);
                         }
-                        if (!bit32_is_supported) {
-                            if (Utilities.CheckSystemWow64Support(ref show_false_button)) {
-                                bit32_is_supported = true;
-                                target_trh = OBDELIXTargetRegistryHive.trh64Bits;
+                        if (!dual) {
+                            if (Utilities.CheckSystemWow64Support(ref isWow64)) {
+                                dual = true;
+                                target = OBDELIXTargetRegistryHive.trh64Bits;
                             }
                         } else
-                            bit32_is_supported = false;
-                    } while (bit32_is_supported);
+                            dual = false;
+                    } while (dual);
                 } else if (Utilities.CompareOBDELIXStrings(dllType, "dll")) {
                 }
             } catch (Exception err) {
