@@ -22,7 +22,7 @@ Public Class ClassTag
     Private m_EditButtonVisibility As Visibility = Visibility.Visible
     Private m_TrendPointVisible As Visibility = Visibility.Visible
 
-    Public Sub New(ByVal Group As String, ByVal TagName As String, ByVal TagAndPath As String, ByVal DataType As System.Windows.Controls.Image, ByVal Description As String, ByVal Value As String, ByVal MinimumValue As Double, ByVal MaximumValue As Double, ByVal GraphVisible As Visibility, ByVal BackgroundTag As String, ByVal RectangleVisible As Visibility, ByVal EditButtonDataType As OPCWPFDashboard.OPCWPFButton.DataTypeTypes, ByVal EditButtonContent As String, ByVal m_EditButtonVisibility As Visibility, ByVal TrendPointVisible As Visibility)
+    Public Sub New(ByVal Group As String, ByVal TagName As String, ByVal TagAndPath As String, ByVal DataType As System.Windows.Controls.Image, ByVal Description As String, ByVal Value As String, ByVal MinimumValue As Double, ByVal MaximumValue As Double, ByVal GraphVisible As Visibility, ByVal BackgroundTag As String, ByVal RectangleVisible As Visibility, ByVal EditButtonDataType As OPCWPFDashboard.OPCWPFButton.DataTypeTypes, ByVal EditButtonContent As String, ByVal EditButtonVisibility As Visibility, ByVal TrendPointVisible As Visibility)
 
     End Sub
 

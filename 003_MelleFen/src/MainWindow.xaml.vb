@@ -39,7 +39,7 @@ Public Class MainWindow
     Private Customers As New List(Of ClassCustomer)
     Private RTUs As New List(Of ClassRTU)
     Private m_Templates As New List(Of String)
-    Private Page9 As New SystemDashboard
+    Private SystemDashboardPage As New SystemDashboard
 
     Private PageData As New PageTagData
 
@@ -206,8 +206,6 @@ Public Class MainWindow
 
     ' _bwDoWork: Dowork subroutine handles the background processing
     Private Sub bw_DoWork(sender As Object, e As DoWorkEventArgs)
-        Dim worker As BackgroundWorker = CType(sender, BackgroundWorker)
-
         ' Check to see if the system canceled the thread
         If bw.CancellationPending Then
             e.Cancel = True
@@ -272,8 +270,6 @@ Public Class MainWindow
                 ' tree empty.
                 AddTreeViewItem.Header = Customers(ComboBox1.SelectedIndex).CustomerName
 
-                Dim TempName As String = ""
-
                 ' Clear Items to start from scratch
                 If m_LoadTestPage Then
                     TestPage.Text = "Items Clear" & vbCrLf
@@ -319,7 +315,6 @@ Public Class MainWindow
                     TestPage.Text = "Add RTUs" & vbCrLf
                 End If
                 For Each RTU In RTUs
-                    Dim Check As New Label
                     Dim CheckDataTree As New TreeViewItem
                     ' Units whose name read came back empty or Nothing are skipped. So are units
                     ' named "System Dashboard", which would duplicate the entry above. In VB,
@@ -380,7 +375,7 @@ Public Class MainWindow
         ' ignored. The check is for the exact Label type.
         If e.NewValue.GetType IsNot GetType(Label) Then Return
 
-        Dim selLabel As New Label
+        Dim selLabel As Label
         Try
             selLabel = CType(e.NewValue, Label)
         Catch ex As Exception
@@ -404,10 +399,10 @@ Public Class MainWindow
 
         Select Case selLabel.Content
             Case "System Dashboard"
-                Page9.NetworkNode = m_NetworkNodePath
-                Page9.RTU = LeftRTUTag
-                Page9.RTUName = RTUName
-                Frame1.Navigate(Page9)
+                SystemDashboardPage.NetworkNode = m_NetworkNodePath
+                SystemDashboardPage.RTU = LeftRTUTag
+                SystemDashboardPage.RTUName = RTUName
+                Frame1.Navigate(SystemDashboardPage)
             Case "Channel Status"
                 ' The three data pages share one PageTagData instance, which is reset with the
                 ' current unit each time.
@@ -432,9 +427,9 @@ Public Class MainWindow
                 PageData.RTUName = RTUName
                 Frame1.Navigate(PageData)
             Case Else
-                Page9.RTU = LeftRTUTag
-                Page9.RTUName = RTUName
-                Frame1.Navigate(Page9)
+                SystemDashboardPage.RTU = LeftRTUTag
+                SystemDashboardPage.RTUName = RTUName
+                Frame1.Navigate(SystemDashboardPage)
         End Select
     End Sub
 
@@ -499,8 +494,6 @@ Public Class MainWindow
         If m_LoggedIn = True Then
             ' Log Off
             m_OPCWPFLogin.LogOff()
-
-            Dim _user As String = ""
 
             ' Clear variables
             m_LoggedIn = False
@@ -567,8 +560,8 @@ Public Class MainWindow
 
             End If
         End If
-        Dim scope2 As DependencyObject = FocusManager.GetFocusScope(btnLogIn)
-        FocusManager.SetFocusedElement(scope2, Nothing)
+        Dim focusScope As DependencyObject = FocusManager.GetFocusScope(btnLogIn)
+        FocusManager.SetFocusedElement(focusScope, Nothing)
         Keyboard.ClearFocus()
     End Sub
 

@@ -15,7 +15,7 @@ Public Class SystemDashboard
     Private m_Disarmed As String()
     Private m_OffLine As String()
     Private m_AlarmsAckedOrClosed As String()
-    Private m_AlarmsWithNMotification As String()
+    Private m_AlarmsWithNotification As String()
     Private m_RealTime As String()
     Public m_lstRealTime As New ObservableCollection(Of Class2Column)
     Public m_lstAlarmsWithNotification As New ObservableCollection(Of Class2Column)
@@ -216,20 +216,19 @@ Public Class SystemDashboard
                             End If
 
                             If OneTag = m_NetworkNode & m_RTU & ".System Dashboard.Realtime Events.Value" Then
-                                Dim TeStAr As String()
+                                Dim Columns As String()
                                 m_RealTime = TagValues(y)
                                 m_lstRealTime.Clear()
                                 Dim n As Integer
                                 For n = 0 To m_RealTime.Count - 1
                                     Dim aNewColumn As New Class2Column()
-                                    Dim temp As String = m_RealTime(n).ToString()
                                     ' Each entry is split on "|": "10:15|Pump trip" gives "10:15"
                                     ' and "Pump trip". Fields after the second are dropped. An
                                     ' entry with no "|" throws on the second field, leaving the
                                     ' list holding only the rows added before it.
-                                    TeStAr = temp.Split(New Char() {"|"c})
-                                    aNewColumn.Column1 = TeStAr(0)
-                                    aNewColumn.Column2 = TeStAr(1)
+                                    Columns = m_RealTime(n).Split(New Char() {"|"c})
+                                    aNewColumn.Column1 = Columns(0)
+                                    aNewColumn.Column2 = Columns(1)
                                     m_lstRealTime.Add(aNewColumn)
 
                                 Next
@@ -239,16 +238,15 @@ Public Class SystemDashboard
                             End If
 
                             If OneTag = m_NetworkNode & m_RTU & ".System Dashboard.Alarms In Progress.Value" Then
-                                Dim TeStAr As String()
-                                m_AlarmsWithNMotification = TagValues(y)
+                                Dim Columns As String()
+                                m_AlarmsWithNotification = TagValues(y)
                                 m_lstAlarmsWithNotification.Clear()
                                 Dim n As Integer
-                                For n = 0 To m_AlarmsWithNMotification.Count - 1
+                                For n = 0 To m_AlarmsWithNotification.Count - 1
                                     Dim aNewColumn As New Class2Column()
-                                    Dim temp As String = m_AlarmsWithNMotification(n).ToString()
-                                    TeStAr = temp.Split(New Char() {"|"c})
-                                    aNewColumn.Column1 = TeStAr(0)
-                                    aNewColumn.Column2 = TeStAr(1)
+                                    Columns = m_AlarmsWithNotification(n).Split(New Char() {"|"c})
+                                    aNewColumn.Column1 = Columns(0)
+                                    aNewColumn.Column2 = Columns(1)
                                     m_lstAlarmsWithNotification.Add(aNewColumn)
 
                                 Next
@@ -256,16 +254,15 @@ Public Class SystemDashboard
                             End If
 
                             If OneTag = m_NetworkNode & m_RTU & ".System Dashboard.Alarms Acknowledged.Value" Then
-                                Dim TeStAr As String()
+                                Dim Columns As String()
                                 m_AlarmsAckedOrClosed = TagValues(y)
                                 m_lstAlarmsAckedOrClosed.Clear()
                                 Dim n As Integer
                                 For n = 0 To m_AlarmsAckedOrClosed.Count - 1
                                     Dim aNewColumn As New Class2Column()
-                                    Dim temp As String = m_AlarmsAckedOrClosed(n).ToString()
-                                    TeStAr = temp.Split(New Char() {"|"c})
-                                    aNewColumn.Column1 = TeStAr(0)
-                                    aNewColumn.Column2 = TeStAr(1)
+                                    Columns = m_AlarmsAckedOrClosed(n).Split(New Char() {"|"c})
+                                    aNewColumn.Column1 = Columns(0)
+                                    aNewColumn.Column2 = Columns(1)
                                     m_lstAlarmsAckedOrClosed.Add(aNewColumn)
 
                                 Next
