@@ -112,8 +112,6 @@ Public Class LoginForm1
             Exit Sub
         End If
 
-        strUserName = ""
-        strPassword = ""
         Line = AllLinesFromFile.Item(m_UserNameIndex)
         iStartPos = Line.LastIndexOf("value=""") + 7
         iEndPos = Line.LastIndexOf("""/>")
