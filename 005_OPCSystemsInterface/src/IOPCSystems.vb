@@ -149,7 +149,7 @@ Public Interface IOPCSystems
 
 
 	'*********************************************************************************************
-	' Indusfot DB Interface
+	' Indusoft DB Interface
 	'*** Databases ***
 	Function AddDB(ByVal DBName As String) As Boolean
 	Function SecureAddDB(ByVal SecUserName As String, ByVal SecPasswordEncrypted As String, ByVal DBName As String) As String()
