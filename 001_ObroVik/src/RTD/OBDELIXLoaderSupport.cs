@@ -309,8 +309,8 @@ namespace ObroVik.RTD {
         /// </summary>
         private void DoError(object sender, Exception e) {
             string text = "The add-in registration fails. See 'Details' section to get more detailed information about the error.";
-            string text2 = "{0} error: the setup has fired an exception. ";
-            OBDELIXExceptionManager.ShowDialog(string.Format(text2, sender.GetType().FullName), text, e,
+            string captionFormat = "{0} error: the setup has fired an exception. ";
+            OBDELIXExceptionManager.ShowDialog(string.Format(captionFormat, sender.GetType().FullName), text, e,
                                            MessageBoxButtons.OK, MessageBoxIcon.Hand, OBDELIXExceptionManager.UserErrorDefaultButton.Default);
         }
         /// <summary>
